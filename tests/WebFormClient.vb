@@ -30,11 +30,11 @@ Public Class WebFormClient
     End Sub
 
     Public Function IsEnabled(ByVal strButton As String) As Boolean
-        Return Not Regex.Match(Html, "<input [^>]*name=""" & strButton & """[^>]*>").Value.Contains("disabled=")
+        Return Not InputTag(strButton).Contains("disabled=")
     End Function
 
     Public Function InputValue(ByVal strName As String) As String
-        Return Attribute(Regex.Match(Html, "<input [^>]*name=""" & strName & """[^>]*>").Value, "value")
+        Return Attribute(InputTag(strName), "value")
     End Function
 
     Public Function Options(ByVal strList As String) As String()
@@ -65,6 +65,10 @@ Public Class WebFormClient
             Html = Encoding.UTF8.GetString(client.UploadValues(mstrUrl, form))
         End Using
     End Sub
+
+    Private Function InputTag(ByVal strName As String) As String
+        Return Regex.Match(Html, "<input [^>]*name=""" & strName & """[^>]*>").Value
+    End Function
 
     Private Function ListMarkup(ByVal strList As String) As String
         Return Regex.Match(Html, "<select name=""" & strList & """[\s\S]*?</select>").Value
