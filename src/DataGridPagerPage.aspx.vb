@@ -139,9 +139,9 @@ Public Class DataGridPagerPage
         Dim blnFirstPage As Boolean
         Dim blnLastPage As Boolean
 
-        blnFirstPage = CType(IIf(DataGrid1.CurrentPageIndex = 0, True, False), Boolean)
+        blnFirstPage = (DataGrid1.CurrentPageIndex = 0)
         ' With a single page both flags are true and all four buttons are disabled.
-        blnLastPage = CType(IIf(DataGrid1.CurrentPageIndex = DataGrid1.PageCount - 1, True, False), Boolean)
+        blnLastPage = (DataGrid1.CurrentPageIndex = DataGrid1.PageCount - 1)
 
         btnFirst.Enabled = Not blnFirstPage
         btnPrevious.Enabled = Not blnFirstPage
