@@ -23,9 +23,9 @@ Public Class MyBaseClass
     ' ページデータソースを作成します
     Public Function CreatePagedDataSource(ByVal strSQL As String, Optional ByVal intPageSize As Integer = 10, Optional ByVal intPageIndex As Integer = 0) As PagedDataSource
 
-        Dim mpds As New PagedDataSource
+        Dim pds As New PagedDataSource
 
-        With mpds
+        With pds
             ' PagedDataSource
             ' ビューをデータ元にセットします
             .DataSource = CreateDataView(strSQL)
@@ -40,7 +40,7 @@ Public Class MyBaseClass
         End With
 
         ' 完成したデータソースのハンドル
-        Return mpds
+        Return pds
 
     End Function
 
@@ -53,12 +53,12 @@ Public Class MyBaseClass
 
         ' アダプタと表を作り、データを入れます
         Dim oAdapter As New OleDb.OleDbDataAdapter(strSQL, oConn)
-        Dim mdtCustomers As New DataTable
+        Dim dtCustomers As New DataTable
         ' Fill opens the closed connection and closes it again afterwards.
-        oAdapter.Fill(mdtCustomers)
+        oAdapter.Fill(dtCustomers)
 
         ' 表を返します
-        Return mdtCustomers
+        Return dtCustomers
 
     End Function
 
@@ -71,11 +71,11 @@ Public Class MyBaseClass
 
         ' アダプタと表を作り、データを入れます
         Dim oAdapter As New OleDb.OleDbDataAdapter(strSQL, oConn)
-        Dim mdtCustomers As New DataTable
-        oAdapter.Fill(mdtCustomers)
+        Dim dtCustomers As New DataTable
+        oAdapter.Fill(dtCustomers)
 
         ' VIEWを返します
-        Return New DataView(mdtCustomers)
+        Return New DataView(dtCustomers)
 
     End Function
 

@@ -96,9 +96,9 @@ Public Class PagedListPage
     ' ページデータソースを作成します
     Public Function CreatePagedDataSource(ByVal strSQL As String, Optional ByVal intPageSize As Integer = 10, Optional ByVal intPageIndex As Integer = 0) As PagedDataSource
 
-        Dim mpds As New PagedDataSource
+        Dim pds As New PagedDataSource
 
-        With mpds
+        With pds
             ' PagedDataSource
             ' ビューをデータ元にセットします
             .DataSource = CreateDataView(strSQL)
@@ -113,7 +113,7 @@ Public Class PagedListPage
         End With
 
         ' 完成したデータソースのハンドル
-        Return mpds
+        Return pds
 
     End Function
 
@@ -128,11 +128,11 @@ Public Class PagedListPage
 
         ' アダプタと表を作り、データを入れます
         Dim oAdapter As New OleDb.OleDbDataAdapter(strSQL, oConn)
-        Dim mdtCustomers As New DataTable
-        oAdapter.Fill(mdtCustomers)
+        Dim dtCustomers As New DataTable
+        oAdapter.Fill(dtCustomers)
 
         ' VIEWを返します
-        Return New DataView(mdtCustomers)
+        Return New DataView(dtCustomers)
 
     End Function
 
